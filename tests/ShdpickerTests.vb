@@ -1,0 +1,120 @@
+Imports System.Reflection
+Imports datetimepicker
+
+Public Class ShdpickerTests
+    Implements IDisposable
+
+    Private ReadOnly host As New Form
+    Private ReadOnly picker As New shdpicker
+
+    Public Sub New()
+        host.Controls.Add(picker)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        host.Dispose()
+    End Sub
+
+    ' Raises a control's event through its protected On... method, as Windows Forms does.
+    Private Shared Sub Raise(target As Control, name As String, args As EventArgs)
+        target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {args})
+    End Sub
+
+    Private Sub Press(key As Keys)
+        Raise(picker.TextBox1, "OnKeyDown", New KeyEventArgs(key))
+        Raise(picker.TextBox1, "OnKeyUp", New KeyEventArgs(key))
+    End Sub
+
+    Private Sub ClickAt(index As Integer)
+        Dim p = picker.TextBox1.GetPositionFromCharIndex(index)
+        Raise(picker.TextBox1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, p.X + 1, p.Y + 1, 0))
+    End Sub
+
+    Private Sub Show(value As String)
+        picker.Datevalue = value
+        host.Show()
+    End Sub
+
+    <Fact>
+    Public Sub J1_LoadShowsToday()
+        host.Show()
+        Assert.Equal(Shamsi.ToShamsi(Now), picker.Datevalue)
+    End Sub
+
+    <Fact>
+    Public Sub J2_FocusClickAndArrowsChooseThePart()
+        Show("1400/03/05")
+        Raise(picker.TextBox1, "OnGotFocus", EventArgs.Empty)
+        Assert.Equal("1400", picker.TextBox1.SelectedText)
+        picker.VScrollBar1.Value = 20
+        Press(Keys.Right)
+        Assert.Equal(5, picker.TextBox1.SelectionStart)
+        Assert.Equal(50, picker.VScrollBar1.Value)
+        Press(Keys.Right)
+        Assert.Equal(8, picker.TextBox1.SelectionStart)
+        Press(Keys.Left)
+        Assert.Equal(5, picker.TextBox1.SelectionStart)
+        Press(Keys.Left)
+        Assert.Equal("1400", picker.TextBox1.SelectedText)
+    End Sub
+
+    <Theory>
+    <InlineData(0, 0, 4)>
+    <InlineData(4, 0, 4)>
+    <InlineData(5, 5, 2)>
+    <InlineData(7, 5, 2)>
+    <InlineData(8, 8, 2)>
+    Public Sub J2_ClickChoosesThePartUnderThePointer(index As Integer, start As Integer, length As Integer)
+        Show("1400/03/05")
+        picker.VScrollBar1.Value = 20
+        ClickAt(index)
+        Assert.Equal(start, picker.TextBox1.SelectionStart)
+        Assert.Equal(length, picker.TextBox1.SelectionLength)
+        Assert.Equal(50, picker.VScrollBar1.Value)
+    End Sub
+
+    ' Datevalue (J5) reads back each changed date.
+    <Theory>
+    <InlineData("1400/03/05", 0, Keys.Up, "1401/03/05")>
+    <InlineData("1400/03/05", 0, Keys.Down, "1399/03/05")>
+    <InlineData("1400/09/05", 5, Keys.Up, "1400/10/05")>
+    <InlineData("1400/12/05", 5, Keys.Up, "1400/01/05")>
+    <InlineData("1400/01/05", 5, Keys.Down, "1400/12/05")>
+    <InlineData("1400/03/31", 8, Keys.Up, "1400/03/01")>
+    <InlineData("1400/03/01", 8, Keys.Down, "1400/03/31")>
+    Public Sub J3_UpAndDownChangeTheChosenPart(value As String, index As Integer, key As Keys, expected As String)
+        Show(value)
+        ClickAt(index)
+        Press(key)
+        Assert.Equal(expected, picker.Datevalue)
+        Press(key)
+        Assert.NotEqual(expected, picker.Datevalue)
+    End Sub
+
+    <Fact>
+    Public Sub J1_J6_DateSetBeforeLoadIsPaddedAndKept()
+        Show("1400/3/5")
+        Assert.Equal("1400/03/05", picker.TextBox1.Text)
+    End Sub
+
+    <Theory>
+    <InlineData("99/1/1", "تاریخ مجاز نیست")>
+    <InlineData("0999/01/01", "سال را به صورت کامل (چهار رقمی) وارد کنید")>
+    <InlineData("1400/13/01", "مقدار ماه اشتباه است")>
+    <InlineData("1400/0/01", "مقدار ماه اشتباه است")>
+    <InlineData("1400/01/32", "مقدار روز اشتباه است")>
+    Public Sub J6_RefusedDateThrowsAndKeepsTheShownDate(value As String, message As String)
+        Show("1400/03/05")
+        Dim e = Assert.Throws(Of Exception)(Sub() picker.Datevalue = value)
+        Assert.StartsWith(message, e.Message)
+        Assert.Equal("1400/03/05", picker.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub J7_ShamsiConvertsGregorianDates()
+        Assert.Equal("1400/01/01", Shamsi.ToShamsi(#3/21/2021#))
+        Assert.Equal("1400/10/01", Shamsi.ToShamsi(#12/22/2021#))
+        Assert.Equal("14001", Shamsi.current_year_month(#3/21/2021#))
+        Assert.Equal("140010", Shamsi.current_year_month(#12/22/2021#))
+    End Sub
+End Class
