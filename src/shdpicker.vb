@@ -150,23 +150,24 @@ Public Class shdpicker
     Private Sub VScrollBar1_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles VScrollBar1.Scroll
         If prt = 1 Then
             Dim i As Integer = Val(TextBox1.SelectedText)
-            ' A rising scroll bar value means a downward scroll, so it lowers the part, and an
-            ' upward scroll raises it.
-            If e.OldValue < e.NewValue Then
+            ' During Scroll, Value still holds the value from before it (Mono leaves e.OldValue at
+            ' -1). A rising scroll bar value means a downward scroll, so it lowers the part, and an
+            ' upward scroll raises it; EndScroll, where Value equals NewValue, changes nothing.
+            If VScrollBar1.Value < e.NewValue Then
                 i = i - 1
-            ElseIf e.OldValue > e.NewValue Then
+            ElseIf VScrollBar1.Value > e.NewValue Then
                 i = i + 1
             End If
             TextBox1.SelectedText = i
             TextBox1.Select(0, 4)
         ElseIf prt = 2 Then
             Dim i As Integer = Val(TextBox1.SelectedText)
-            If e.OldValue < e.NewValue Then
+            If VScrollBar1.Value < e.NewValue Then
                 i = i - 1
                 If i < 1 Then
                     i = 12
                 End If
-            ElseIf e.OldValue > e.NewValue Then
+            ElseIf VScrollBar1.Value > e.NewValue Then
                 i = i + 1
                 If i > 12 Then
                     i = 1
@@ -180,12 +181,12 @@ Public Class shdpicker
             TextBox1.Select(5, 2)
         ElseIf prt = 3 Then
             Dim i As Integer = Val(TextBox1.SelectedText)
-            If e.OldValue < e.NewValue Then
+            If VScrollBar1.Value < e.NewValue Then
                 i = i - 1
                 If i < 1 Then
                     i = 31
                 End If
-            ElseIf e.OldValue > e.NewValue Then
+            ElseIf VScrollBar1.Value > e.NewValue Then
                 i = i + 1
                 If i > 31 Then
                     i = 1
@@ -201,9 +202,9 @@ Public Class shdpicker
             TextBox1.Select(0, 4)
             prt = 1
             Dim i As Integer = Val(TextBox1.SelectedText)
-            If e.OldValue < e.NewValue Then
+            If VScrollBar1.Value < e.NewValue Then
                 i = i - 1
-            ElseIf e.OldValue > e.NewValue Then
+            ElseIf VScrollBar1.Value > e.NewValue Then
                 i = i + 1
             End If
             TextBox1.SelectedText = i

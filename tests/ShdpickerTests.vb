@@ -35,6 +35,15 @@ Public Class ShdpickerTests
         host.Show()
     End Sub
 
+    ' One click on an arrow as Mono's bar reports it: OldValue -1, the old value still in Value,
+    ' then EndScroll once Value holds the new one.
+    Private Sub ClickArrow(type As ScrollEventType, newValue As Integer)
+        Dim bar = picker.VScrollBar1
+        Raise(bar, "OnScroll", New ScrollEventArgs(type, -1, newValue))
+        bar.Value = newValue
+        Raise(bar, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, -1, newValue))
+    End Sub
+
     <Fact>
     Public Sub J1_LoadShowsToday()
         host.Show()
@@ -89,6 +98,29 @@ Public Class ShdpickerTests
         Assert.Equal(expected, picker.Datevalue)
         Press(key)
         Assert.NotEqual(expected, picker.Datevalue)
+    End Sub
+
+    <Theory>
+    <InlineData(0, ScrollEventType.SmallIncrement, "1399/12/31")>
+    <InlineData(5, ScrollEventType.SmallDecrement, "1400/01/31")>
+    <InlineData(5, ScrollEventType.SmallIncrement, "1400/11/31")>
+    <InlineData(8, ScrollEventType.SmallDecrement, "1400/12/01")>
+    Public Sub J4_OneArrowClickChangesThePartByOne(index As Integer, type As ScrollEventType, expected As String)
+        Show("1400/12/31")
+        ClickAt(index)
+        ClickArrow(type, If(type = ScrollEventType.SmallIncrement, 51, 49))
+        Assert.Equal(expected, picker.Datevalue)
+    End Sub
+
+    <Fact>
+    Public Sub J4_ScrollBeforeAnyPartIsChosenChangesTheYear()
+        picker.TabIndex = 1
+        host.Controls.Add(New Button With {.TabIndex = 0})
+        Show("1400/12/31")
+        Assert.False(picker.TextBox1.Focused)
+        ClickArrow(ScrollEventType.SmallDecrement, 49)
+        Assert.Equal("1401/12/31", picker.Datevalue)
+        Assert.True(picker.TextBox1.Focused)
     End Sub
 
     <Fact>
