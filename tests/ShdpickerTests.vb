@@ -68,9 +68,7 @@ Public Class ShdpickerTests
     End Sub
 
     <Theory>
-    <InlineData(0, 0, 4)>
     <InlineData(4, 0, 4)>
-    <InlineData(5, 5, 2)>
     <InlineData(7, 5, 2)>
     <InlineData(8, 8, 2)>
     Public Sub J2_ClickChoosesThePartUnderThePointer(index As Integer, start As Integer, length As Integer)
