@@ -211,6 +211,9 @@ Public Class shdpicker
             TextBox1.Focus()
             TextBox1.Select(0, 4)
         End If
+        ' The bar takes NewValue once Scroll returns; keeping it in the middle lets every click
+        ' move the part, however many come without a key or click on the text box between them.
+        e.NewValue = 50
     End Sub
     Private Function cudate() As String
         Return TextBox1.Text

@@ -35,13 +35,15 @@ Public Class ShdpickerTests
         host.Show()
     End Sub
 
-    ' One click on an arrow as Mono's bar reports it: OldValue -1, the old value still in Value,
-    ' then EndScroll once Value holds the new one.
-    Private Sub ClickArrow(type As ScrollEventType, newValue As Integer)
+    ' One click on an arrow as Mono's bar reports it: OldValue -1, the old value still in Value and
+    ' the new one kept within the bar's range, then EndScroll once Value holds the handler's NewValue.
+    Private Sub ClickArrow(type As ScrollEventType)
         Dim bar = picker.VScrollBar1
-        Raise(bar, "OnScroll", New ScrollEventArgs(type, -1, newValue))
-        bar.Value = newValue
-        Raise(bar, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, -1, newValue))
+        Dim newValue = If(type = ScrollEventType.SmallIncrement, Math.Min(bar.Value + 1, bar.Maximum - bar.LargeChange + 1), Math.Max(bar.Value - 1, bar.Minimum))
+        Dim args As New ScrollEventArgs(type, -1, newValue)
+        Raise(bar, "OnScroll", args)
+        bar.Value = args.NewValue
+        Raise(bar, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, -1, bar.Value))
     End Sub
 
     <Fact>
@@ -106,8 +108,18 @@ Public Class ShdpickerTests
     Public Sub J4_OneArrowClickChangesThePartByOne(index As Integer, type As ScrollEventType, expected As String)
         Show("1400/12/31")
         ClickAt(index)
-        ClickArrow(type, If(type = ScrollEventType.SmallIncrement, 51, 49))
+        ClickArrow(type)
         Assert.Equal(expected, picker.Datevalue)
+    End Sub
+
+    <Fact>
+    Public Sub J4_ManyArrowClicksInARowEachChangeThePart()
+        Show("1400/12/31")
+        ClickAt(0)
+        For n = 1 To 60
+            ClickArrow(ScrollEventType.SmallDecrement)
+        Next
+        Assert.Equal("1460/12/31", picker.Datevalue)
     End Sub
 
     <Fact>
@@ -116,7 +128,7 @@ Public Class ShdpickerTests
         host.Controls.Add(New Button With {.TabIndex = 0})
         Show("1400/12/31")
         Assert.False(picker.TextBox1.Focused)
-        ClickArrow(ScrollEventType.SmallDecrement, 49)
+        ClickArrow(ScrollEventType.SmallDecrement)
         Assert.Equal("1401/12/31", picker.Datevalue)
         Assert.True(picker.TextBox1.Focused)
     End Sub
