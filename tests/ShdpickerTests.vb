@@ -47,13 +47,13 @@ Public Class ShdpickerTests
     End Sub
 
     <Fact>
-    Public Sub J1_LoadShowsToday()
+    Public Sub LoadShowsToday()
         host.Show()
         Assert.Equal(Shamsi.ToShamsi(Now), picker.Datevalue)
     End Sub
 
     <Fact>
-    Public Sub J2_FocusClickAndArrowsChooseThePart()
+    Public Sub FocusClickAndArrowsChooseThePart()
         Show("1400/03/05")
         Raise(picker.TextBox1, "OnGotFocus", EventArgs.Empty)
         Assert.Equal("1400", picker.TextBox1.SelectedText)
@@ -73,7 +73,7 @@ Public Class ShdpickerTests
     <InlineData(4, 0, 4)>
     <InlineData(7, 5, 2)>
     <InlineData(8, 8, 2)>
-    Public Sub J2_ClickChoosesThePartUnderThePointer(index As Integer, start As Integer, length As Integer)
+    Public Sub ClickChoosesThePartUnderThePointer(index As Integer, start As Integer, length As Integer)
         Show("1400/03/05")
         picker.VScrollBar1.Value = 20
         ClickAt(index)
@@ -82,7 +82,7 @@ Public Class ShdpickerTests
         Assert.Equal(50, picker.VScrollBar1.Value)
     End Sub
 
-    ' Datevalue (J5) reads back each changed date.
+    ' Datevalue reads back each changed date.
     <Theory>
     <InlineData("1400/03/05", 0, Keys.Up, "1401/03/05")>
     <InlineData("1400/03/05", 0, Keys.Down, "1399/03/05")>
@@ -91,7 +91,7 @@ Public Class ShdpickerTests
     <InlineData("1400/01/05", 5, Keys.Down, "1400/12/05")>
     <InlineData("1400/03/31", 8, Keys.Up, "1400/03/01")>
     <InlineData("1400/03/01", 8, Keys.Down, "1400/03/31")>
-    Public Sub J3_UpAndDownChangeTheChosenPart(value As String, index As Integer, key As Keys, expected As String)
+    Public Sub UpAndDownChangeTheChosenPart(value As String, index As Integer, key As Keys, expected As String)
         Show(value)
         ClickAt(index)
         Press(key)
@@ -105,7 +105,7 @@ Public Class ShdpickerTests
     <InlineData(5, ScrollEventType.SmallDecrement, "1400/01/31")>
     <InlineData(5, ScrollEventType.SmallIncrement, "1400/11/31")>
     <InlineData(8, ScrollEventType.SmallDecrement, "1400/12/01")>
-    Public Sub J4_OneArrowClickChangesThePartByOne(index As Integer, type As ScrollEventType, expected As String)
+    Public Sub OneArrowClickChangesThePartByOne(index As Integer, type As ScrollEventType, expected As String)
         Show("1400/12/31")
         ClickAt(index)
         ClickArrow(type)
@@ -113,7 +113,7 @@ Public Class ShdpickerTests
     End Sub
 
     <Fact>
-    Public Sub J4_ManyArrowClicksInARowEachChangeThePart()
+    Public Sub ManyArrowClicksInARowEachChangeThePart()
         Show("1400/12/31")
         ClickAt(0)
         For n = 1 To 60
@@ -123,7 +123,7 @@ Public Class ShdpickerTests
     End Sub
 
     <Fact>
-    Public Sub J4_ScrollBeforeAnyPartIsChosenChangesTheYear()
+    Public Sub ScrollBeforeAnyPartIsChosenChangesTheYear()
         picker.TabIndex = 1
         host.Controls.Add(New Button With {.TabIndex = 0})
         Show("1400/12/31")
@@ -134,7 +134,7 @@ Public Class ShdpickerTests
     End Sub
 
     <Fact>
-    Public Sub J1_J6_DateSetBeforeLoadIsPaddedAndKept()
+    Public Sub DateSetBeforeLoadIsPaddedAndKept()
         Show("1400/3/5")
         Assert.Equal("1400/03/05", picker.TextBox1.Text)
     End Sub
@@ -145,7 +145,7 @@ Public Class ShdpickerTests
     <InlineData("1400/13/01", "مقدار ماه اشتباه است")>
     <InlineData("1400/0/01", "مقدار ماه اشتباه است")>
     <InlineData("1400/01/32", "مقدار روز اشتباه است")>
-    Public Sub J6_RefusedDateThrowsAndKeepsTheShownDate(value As String, message As String)
+    Public Sub RefusedDateThrowsAndKeepsTheShownDate(value As String, message As String)
         Show("1400/03/05")
         Dim e = Assert.Throws(Of Exception)(Sub() picker.Datevalue = value)
         Assert.StartsWith(message, e.Message)
@@ -153,7 +153,7 @@ Public Class ShdpickerTests
     End Sub
 
     <Fact>
-    Public Sub J7_ShamsiConvertsGregorianDates()
+    Public Sub ShamsiConvertsGregorianDates()
         Assert.Equal("1400/01/01", Shamsi.ToShamsi(#3/21/2021#))
         Assert.Equal("1400/10/01", Shamsi.ToShamsi(#12/22/2021#))
         Assert.Equal("14001", Shamsi.current_year_month(#3/21/2021#))
