@@ -4,7 +4,7 @@ Public Class shdpicker
     ''' and 9). All offsets assume the fixed yyyy/mm/dd layout.
     ''' </summary>
     Dim prt As Integer
-    Private Sub UserControl1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub shdpicker_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Datevalue reads the text box, so it is empty here only if no date was set before the
         ' control loaded; in that case today's Persian date is shown.
         If Datevalue = "" Then
