@@ -250,9 +250,8 @@ Public Class shdpicker
             Return cudate()
         End Get
         Set(ByVal value As String)
-            Dim tarikh As String = value
             ' The value must hold at least three parts split by "/".
-            Dim tav() As String = tarikh.Split("/")
+            Dim tav() As String = value.Split("/")
             Dim sal = tav(0), mah = tav(1), roz = tav(2)
             If Val(roz) < 10 Then
                 roz = "0" & Val(roz)
